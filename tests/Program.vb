@@ -1,0 +1,40 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' Opens the program's windows the way the program joins them, in a working folder of each test's own.
+Module Program
+    Public Const Key As String = "Software\ObbeNorTests"
+
+    ' Writes ObbeNor.xml into a new working folder; each entry is the attributes of one log element.
+    Function UseConfig(ParamArray logs() As String) As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(folder)
+        Environment.CurrentDirectory = folder
+        File.WriteAllText("ObbeNor.xml", "<GaltarixLogReader><Logs><log " & String.Join(" /><log ", logs) & " /></Logs></GaltarixLogReader>")
+        Return folder
+    End Function
+
+    ' Runs action on the first open form of that name once it shows, from inside its modal loop.
+    Sub WhenShown(ByVal name As String, ByVal action As Action(Of Form))
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim shown As Form = Application.OpenForms(name)
+                                   If shown Is Nothing OrElse Not shown.Visible Then Return
+                                   timer.Dispose()
+                                   action(shown)
+                               End Sub
+        timer.Start()
+    End Sub
+
+    ' Creates MainForm, accepts the terms and shows it; returns whether the terms dialog was modal.
+    Function OpenMainForm(Optional ByRef termsModal As Boolean = False) As ObbeNor.MainForm
+        Dim modal As Boolean
+        WhenShown("SLA", Sub(sla)
+                             modal = sla.Modal
+                             CType(sla, ObbeNor.SLA).btnAccept.PerformClick()
+                         End Sub)
+        Dim form As New ObbeNor.MainForm()
+        termsModal = modal
+        form.Show()
+        Return form
+    End Function
+End Module
