@@ -4,13 +4,23 @@
 Module Program
     Public Const Key As String = "Software\ObbeNorTests"
 
-    ' Writes ObbeNor.xml into a new working folder; each entry is the attributes of one log element.
+    ' Writes ObbeNor.xml into a new working folder, which is also the temp folder that exports go
+    ' under; each entry is the attributes of one log element.
     Function UseConfig(ParamArray logs() As String) As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(folder)
         Environment.CurrentDirectory = folder
+        Environment.SetEnvironmentVariable("temp", folder)
         File.WriteAllText("ObbeNor.xml", "<GaltarixLogReader><Logs><log " & String.Join(" /><log ", logs) & " /></Logs></GaltarixLogReader>")
         Return folder
+    End Function
+
+    ' Names the entries of the one zip that an export wrote under folder.
+    Function ZipEntries(ByVal folder As String) As String()
+        Dim zip As String = Directory.GetFiles(Path.Combine(folder, "ObbeNor"), "Logs_*.zip").Single()
+        Using archive As New ICSharpCode.SharpZipLib.Zip.ZipFile(zip)
+            Return archive.Cast(Of ICSharpCode.SharpZipLib.Zip.ZipEntry)().Select(Function(entry) entry.Name).OrderBy(Function(name) name).ToArray()
+        End Using
     End Function
 
     ' Runs action on the first open form of that name once it shows, from inside its modal loop.
