@@ -12,7 +12,7 @@ Public Class IniTests
     Sub ListsProductsWhoseIniCheckPasses()
         Dim folder As String = UseConfig()
         Dim ini As String = WriteIni(folder, "; product settings" & vbLf & "[Install]" & vbLf & " Path = C:\App " & vbLf & "Empty=" & vbLf & "[Logs]" & vbLf & "Dir=C:\App\Logs" & vbLf)
-        UseConfig("name=""FileOnly"" installed_type=""I"" installed_location=""" & ini & """",
+        WriteConfig("name=""FileOnly"" installed_type=""I"" installed_location=""" & ini & """",
                   "name=""Key"" installed_type=""I"" installed_location=""" & ini & """ installed_value=""install\PATH""",
                   "name=""Section"" installed_type=""I"" installed_location=""" & ini & """ installed_value=""Logs""",
                   "name=""EmptyKey"" installed_type=""I"" installed_location=""" & ini & """ installed_value=""Install\Empty""",
@@ -31,10 +31,10 @@ Public Class IniTests
         File.WriteAllText(Path.Combine(folder, "logs", "app.log"), "log")
         File.WriteAllText(Path.Combine(folder, "logs", "notes.txt"), "not a log")
         Dim ini As String = WriteIni(folder, "[Logs]" & vbLf & "dir=" & folder & "\logs" & vbLf)
-        UseConfig("name=""IniProduct"" installed_type=""I"" installed_location=""" & ini & """ log_type=""I"" log_location=""" & ini & """ suffix=""\"" format=""\.log$"" log_value=""LOGS\Dir""")
+        WriteConfig("name=""IniProduct"" installed_type=""I"" installed_location=""" & ini & """ log_type=""I"" log_location=""" & ini & """ suffix=""\"" format=""\.log$"" log_value=""LOGS\Dir""")
         Using form As ObbeNor.MainForm = OpenMainForm()
             form.ExportToolStripMenuItem.PerformClick()
         End Using
-        Assert.Equal({"IniProduct/app.log"}, ZipEntries(Environment.CurrentDirectory))
+        Assert.Equal({"IniProduct/app.log"}, ZipEntries(Path.Combine(folder, "ObbeNor")))
     End Sub
 End Class

@@ -26,17 +26,19 @@ Public Class MainFormTests
     Sub AboutOpensModallyAndOkCloses()
         UseConfig("name=""None"" installed_type=""X""")
         Using form As ObbeNor.MainForm = OpenMainForm()
-            Dim aboutModal As Boolean
-            Dim about As ObbeNor.AboutBox1 = Nothing
+            Dim aboutModal, closedByOk As Boolean
+            Dim version As String = ""
             WhenShown("AboutBox1", Sub(shown)
-                                       about = shown
-                                       aboutModal = shown.Modal
+                                       Dim about As ObbeNor.AboutBox1 = shown
+                                       aboutModal = about.Modal
+                                       version = about.LabelVersion.Text
                                        about.OKButton.PerformClick()
+                                       closedByOk = Not about.Visible
                                    End Sub)
             form.AboutToolStripMenuItem.PerformClick()
             Assert.True(aboutModal)
-            Assert.Equal("Version " & GetType(ObbeNor.MainForm).Assembly.GetName().Version.ToString, about.LabelVersion.Text)
-            Assert.False(about.Visible)
+            Assert.Equal("Version " & GetType(ObbeNor.MainForm).Assembly.GetName().Version.ToString, version)
+            Assert.True(closedByOk)
         End Using
     End Sub
 

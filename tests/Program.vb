@@ -11,26 +11,37 @@ Module Program
         Directory.CreateDirectory(folder)
         Environment.CurrentDirectory = folder
         Environment.SetEnvironmentVariable("temp", folder)
-        File.WriteAllText("ObbeNor.xml", "<GaltarixLogReader><Logs><log " & String.Join(" /><log ", logs) & " /></Logs></GaltarixLogReader>")
+        WriteConfig(logs)
         Return folder
     End Function
 
-    ' Names the entries of the one zip that an export wrote under folder.
+    ' Writes ObbeNor.xml into the working folder.
+    Sub WriteConfig(ParamArray logs() As String)
+        File.WriteAllText("ObbeNor.xml", "<GaltarixLogReader><Logs><log " & String.Join(" /><log ", logs) & " /></Logs></GaltarixLogReader>")
+    End Sub
+
+    ' Names the entries of the one zip that an export wrote into folder.
     Function ZipEntries(ByVal folder As String) As String()
-        Dim zip As String = Directory.GetFiles(Path.Combine(folder, "ObbeNor"), "Logs_*.zip").Single()
+        Dim zip As String = Directory.GetFiles(folder, "Logs_*.zip").Single()
         Using archive As New ICSharpCode.SharpZipLib.Zip.ZipFile(zip)
             Return archive.Cast(Of ICSharpCode.SharpZipLib.Zip.ZipEntry)().Select(Function(entry) entry.Name).OrderBy(Function(name) name).ToArray()
         End Using
     End Function
 
-    ' Runs action on the first open form of that name once it shows, from inside its modal loop.
+    ' Runs action on the first open form of that name once it shows, from inside its modal loop;
+    ' closes the form if it is still open after that, so that a failing test ends.
     Sub WhenShown(ByVal name As String, ByVal action As Action(Of Form))
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
                                    Dim shown As Form = Application.OpenForms(name)
                                    If shown Is Nothing OrElse Not shown.Visible Then Return
                                    timer.Dispose()
-                                   action(shown)
+                                   Try
+                                       action(shown)
+                                   Catch ex As Exception
+                                       Console.WriteLine(ex)
+                                   End Try
+                                   If shown.Visible Then shown.Close()
                                End Sub
         timer.Start()
     End Sub
