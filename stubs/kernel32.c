@@ -63,7 +63,7 @@ static int copy_value(char *out, size_t size, const char *value)
     return (int)n;
 }
 
-struct lookup { const char *key; char *out; int size; int found; };
+struct lookup { const char *key; char *out; int size; int length; };
 
 static int find_key(char *entry, void *ctx)
 {
@@ -74,7 +74,7 @@ static int find_key(char *entry, void *ctx)
     *eq = '\0';
     if (strcasecmp(trim(entry), l->key) != 0)
         return 0;
-    l->found = copy_value(l->out, l->size, trim(eq + 1)) + 1;
+    l->length = copy_value(l->out, l->size, trim(eq + 1));
     return 1;
 }
 
@@ -82,10 +82,10 @@ static int find_key(char *entry, void *ctx)
 int GetPrivateProfileStringA(const char *lpAppName, const char *lpKeyName, const char *lpDefault,
                              char *lpReturnedString, int nSize, const char *lpFileName)
 {
-    struct lookup l = { lpKeyName, lpReturnedString, nSize, 0 };
+    struct lookup l = { lpKeyName, lpReturnedString, nSize, -1 };
     each_entry(lpFileName, lpAppName, find_key, &l);
-    if (l.found)
-        return l.found - 1;
+    if (l.length >= 0)
+        return l.length;
     return copy_value(lpReturnedString, nSize, lpDefault ? lpDefault : "");
 }
 
