@@ -6,7 +6,7 @@ Partial Class MainForm
 
     'API calls to read info from INI Files 
     Private Declare Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
-    Private Declare Function GetPrivateProfileSection Lib "kernel32" Alias "GetPrivateProfileSectionA" (ByVal sSectionName As String, ByVal sReturnedString As String, ByVal lSize As Long, ByVal sFileName As String) As Long
+    Private Declare Function GetPrivateProfileSection Lib "kernel32" Alias "GetPrivateProfileSectionA" (ByVal sSectionName As String, ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As String) As Integer
 
     Dim doc As New XmlDocument()
     ''' <summary>
@@ -145,8 +145,7 @@ Partial Class MainForm
             If (CheckBoxAllLogs.Checked = True) Then
                 For Each Item In CheckedListBoxProducts.Items
                     If Item.ToString = node.Attributes("name").Value Then
-                        ' Once reached this stays in force for the rest of ExportLogs, so failures
-                        ' in ExportLog, MakeZIP and the Temp delete are skipped silently too.
+                        ' A failing ExportLog is skipped silently; this ends before the zip is made.
                         On Error Resume Next
                         'Clears previous values in case of failed On Error and re-write of varible
                         LogPath = ""
@@ -184,6 +183,7 @@ Partial Class MainForm
                 Next
             End If
         Next
+        On Error GoTo 0
         'Creates the zip file
         MakeZIP(Destination & "\Logs_" & Now.ToString("yyyy-MM-dd_HH-mm-ss") & ".zip", Destination & "\Temp\")
         ' The zip is written beside Temp, not inside it, so the archive never includes itself. The
@@ -280,7 +280,7 @@ Partial Class MainForm
                     KeyVaule = GetINISetting(LogPath, Section, Descriptor)
                     KeyVaule = KeyVaule & Suffix
                     'Calls copylogfile function to copy the logs to the destination folder
-                    CopyLogFiles(KeyVaule, Destination, Format)
+                    CopyLogFiles(KeyVaule, Destination, MakeFormat(Format))
                 End If
         End Select
     End Sub
@@ -368,9 +368,8 @@ Partial Class MainForm
             ' is supported: "%A%\%B%" looks up a variable named "A%\%B".
             Match = envRegEx.Match(tmpFormat)
             Dim path As String = System.Environment.GetEnvironmentVariable(Match.Groups(1).Value)
-            ' If the variable is not set, path is Nothing and Replace raises rather than returning
-            ' the text unchanged.
-            tmpFormat = envRegEx.Replace(tmpFormat, path)
+            ' If the variable is not set, the text is returned unchanged.
+            If path IsNot Nothing Then tmpFormat = envRegEx.Replace(tmpFormat, path)
         End If
         MakeEnvFormat = tmpFormat
     End Function
@@ -405,19 +404,19 @@ Partial Class MainForm
     End Sub
 
     Public Sub MakeZIP(ByVal outPathname As String, ByVal folderName As String)
-        Dim fsOut As FileStream = File.Create(outPathname)
-        Dim zipStream As New ZipOutputStream(fsOut)
-        zipStream.SetLevel(7)
-        ' Skips the folder prefix and its separator: for "C:\T\Temp\" (10 characters) the file
-        ' "C:\T\Temp\Prod\a.log" becomes the entry "Prod\a.log", which CleanName turns into
-        ' "Prod/a.log".
-        Dim folderOffset As Integer = folderName.Length + (If(folderName.EndsWith("\"), 0, 1))
-        CompressFolder(folderName, zipStream, folderOffset)
-        ' Makes Close also close fsOut; Close writes the zip directory, so the archive is only
-        ' complete after it.
-        zipStream.IsStreamOwner = True
-        zipStream.Close()
-        fsOut.Close()
+        Using fsOut As FileStream = File.Create(outPathname)
+            Dim zipStream As New ZipOutputStream(fsOut)
+            zipStream.SetLevel(7)
+            ' Skips the folder prefix and its separator: for "C:\T\Temp\" (10 characters) the file
+            ' "C:\T\Temp\Prod\a.log" becomes the entry "Prod\a.log", which CleanName turns into
+            ' "Prod/a.log".
+            Dim folderOffset As Integer = folderName.Length + (If(folderName.EndsWith("\"), 0, 1))
+            CompressFolder(folderName, zipStream, folderOffset)
+            ' Makes Close also close fsOut; Close writes the zip directory, so the archive is only
+            ' complete after it.
+            zipStream.IsStreamOwner = True
+            zipStream.Close()
+        End Using
     End Sub
 
     Private Sub CompressFolder(ByVal path As String, ByVal zipStream As ZipOutputStream, ByVal folderOffset As Integer)
@@ -475,7 +474,7 @@ Err_:
         StrBuf = Space(1024)
         ' The section comes back as null-separated "key=value" entries in the 1024-character
         ' buffer; Trim strips the padding and the last character dropped is a null.
-        NumByte = GetPrivateProfileSection(Section, StrBuf, 1024&, INIFile)
+        NumByte = GetPrivateProfileSection(Section, StrBuf, 1024, INIFile)
         StrBuf = Trim(StrBuf)
         StrBuf = Mid(StrBuf, 1, Len(StrBuf) - 1)
         GetINISection = StrBuf

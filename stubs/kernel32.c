@@ -6,7 +6,6 @@
  * Sections and keys are matched without regard to case; blank lines and ';' comments are skipped.
  */
 #include <ctype.h>
-#include <stdint.h>
 #include <stdio.h>
 #include <string.h>
 #include <strings.h>
@@ -89,12 +88,12 @@ int GetPrivateProfileStringA(const char *lpAppName, const char *lpKeyName, const
     return copy_value(lpReturnedString, nSize, lpDefault ? lpDefault : "");
 }
 
-struct listing { char *out; int64_t size; int64_t used; };
+struct listing { char *out; int size; int used; };
 
 static int add_entry(char *entry, void *ctx)
 {
     struct listing *l = ctx;
-    int64_t n = (int64_t)strlen(entry) + 1;
+    int n = (int)strlen(entry) + 1;
     if (l->used + n > l->size - 1)
         return 1;
     memcpy(l->out + l->used, entry, n);
@@ -104,8 +103,8 @@ static int add_entry(char *entry, void *ctx)
 
 /* Writes the section's entries, each ended by a NUL, then one more NUL, into the buffer; a
  * missing or empty section gives that one NUL. Returns the length without the last NUL. */
-int64_t GetPrivateProfileSectionA(const char *lpAppName, char *lpReturnedString, int64_t nSize,
-                                  const char *lpFileName)
+int GetPrivateProfileSectionA(const char *lpAppName, char *lpReturnedString, int nSize,
+                              const char *lpFileName)
 {
     struct listing l = { lpReturnedString, nSize, 0 };
     if (nSize <= 0)

@@ -12,7 +12,8 @@ Public Class IniTests
     Sub ListsProductsWhoseIniCheckPasses()
         Dim folder As String = UseConfig()
         Dim ini As String = WriteIni(folder, "; product settings" & vbLf & "[Install]" & vbLf & " Path = C:\App " & vbLf & "Empty=" & vbLf & "[Logs]" & vbLf & "Dir=C:\App\Logs" & vbLf)
-        WriteConfig("name=""FileOnly"" installed_type=""I"" installed_location=""" & ini & """",
+        WriteConfig("name=""UnsetVariable"" installed_type=""I"" installed_location=""%OBBENOR_TEST_UNSET%\app.ini""",
+                  "name=""FileOnly"" installed_type=""I"" installed_location=""" & ini & """",
                   "name=""Key"" installed_type=""I"" installed_location=""" & ini & """ installed_value=""install\PATH""",
                   "name=""Section"" installed_type=""I"" installed_location=""" & ini & """ installed_value=""Logs""",
                   "name=""EmptyKey"" installed_type=""I"" installed_location=""" & ini & """ installed_value=""Install\Empty""",
@@ -28,13 +29,13 @@ Public Class IniTests
     Sub ExportCopiesLogsFromTheFolderInTheIniKey()
         Dim folder As String = UseConfig()
         Directory.CreateDirectory(Path.Combine(folder, "logs"))
-        File.WriteAllText(Path.Combine(folder, "logs", "app.log"), "log")
+        File.WriteAllText(Path.Combine(folder, "logs", "app_2024-05-17.log"), "log")
         File.WriteAllText(Path.Combine(folder, "logs", "notes.txt"), "not a log")
         Dim ini As String = WriteIni(folder, "[Logs]" & vbLf & "dir=" & folder & "\logs" & vbLf)
-        WriteConfig("name=""IniProduct"" installed_type=""I"" installed_location=""" & ini & """ log_type=""I"" log_location=""" & ini & """ suffix=""\"" format=""\.log$"" log_value=""LOGS\Dir""")
+        WriteConfig("name=""IniProduct"" installed_type=""I"" installed_location=""" & ini & """ log_type=""I"" log_location=""" & ini & """ suffix=""\"" format=""_{yyyy}-{mm}-{dd}\.log$"" log_value=""LOGS\Dir""")
         Using form As ObbeNor.MainForm = OpenMainForm()
             form.ExportToolStripMenuItem.PerformClick()
         End Using
-        Assert.Equal({"IniProduct/app.log"}, ZipEntries(Path.Combine(folder, "ObbeNor")))
+        Assert.Equal({"IniProduct/app_2024-05-17.log"}, ZipEntries(Path.Combine(folder, "ObbeNor")))
     End Sub
 End Class
