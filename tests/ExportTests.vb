@@ -3,16 +3,6 @@ Imports Microsoft.Win32
 ' File > Export and File > Set Export Path..., with MSINFO32.exe and explorer.exe from stubs/.
 Public Class ExportTests
 
-    ' Makes a log folder in folder holding files of the given names.
-    Private Shared Function LogFolder(ByVal folder As String, ByVal name As String, ParamArray files() As String) As String
-        Dim logs As String = Path.Combine(folder, name)
-        Directory.CreateDirectory(logs)
-        For Each file In files
-            System.IO.File.WriteAllText(Path.Combine(logs, file), file)
-        Next
-        Return logs
-    End Function
-
     ' An E product whose logs are the files of folder\elogs that end in a day number and .log.
     Private Shared Function EnvProduct(ByVal name As String) As String
         Return "name=""" & name & """ installed_type=""I"" installed_location=""ObbeNor.xml"" log_type=""E"" log_location=""OBBENOR_TEST_LOGS"" suffix=""\"" format=""{dd}\.log"""

@@ -28,10 +28,8 @@ Public Class IniTests
     <Fact>
     Sub ExportCopiesLogsFromTheFolderInTheIniKey()
         Dim folder As String = UseConfig()
-        Directory.CreateDirectory(Path.Combine(folder, "logs"))
-        File.WriteAllText(Path.Combine(folder, "logs", "app_2024-05-17.log"), "log")
-        File.WriteAllText(Path.Combine(folder, "logs", "notes.txt"), "not a log")
-        Dim ini As String = WriteIni(folder, "[Logs]" & vbLf & "dir=" & folder & "\logs" & vbLf)
+        Dim logs As String = LogFolder(folder, "logs", "app_2024-05-17.log", "notes.txt")
+        Dim ini As String = WriteIni(folder, "[Logs]" & vbLf & "dir=" & logs & vbLf)
         WriteConfig("name=""IniProduct"" installed_type=""I"" installed_location=""" & ini & """ log_type=""I"" log_location=""" & ini & """ suffix=""\"" format=""_{yyyy}-{mm}-{dd}\.log$"" log_value=""LOGS\Dir""")
         Using form As ObbeNor.MainForm = OpenMainForm()
             form.ExportToolStripMenuItem.PerformClick()

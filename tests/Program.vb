@@ -20,6 +20,16 @@ Module Program
         File.WriteAllText("ObbeNor.xml", "<GaltarixLogReader><Logs><log " & String.Join(" /><log ", logs) & " /></Logs></GaltarixLogReader>")
     End Sub
 
+    ' Makes a log folder in folder holding files of the given names.
+    Function LogFolder(ByVal folder As String, ByVal name As String, ParamArray files() As String) As String
+        Dim logs As String = Path.Combine(folder, name)
+        Directory.CreateDirectory(logs)
+        For Each file In files
+            System.IO.File.WriteAllText(Path.Combine(logs, file), file)
+        Next
+        Return logs
+    End Function
+
     ' Names the entries of the one zip that an export wrote into folder.
     Function ZipEntries(ByVal folder As String) As String()
         Dim zip As String = Directory.GetFiles(folder, "Logs_*.zip").Single()
