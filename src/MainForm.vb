@@ -261,26 +261,26 @@ Partial Class MainForm
                 'Ini files logs are a mix of registry and env methods
                 'Last entry is always the value plus registry/env var must be read to get value
                 'Parses the LogValue Value to get the INI file, section, and format into 3 parts
-                Dim Descriptor As String = ""
                 Dim Section As String = ""
-                Dim KeyVaule As String = ""
+                Dim Key As String = ""
+                Dim KeyValue As String = ""
                 'The Section
                 I = InStrRev(LogValue, "\")
                 ' log_value is "Section\Key": text before the last backslash is passed as the INI
                 ' section, text after as the key. With no backslash Mid gets a negative length and
                 ' raises; a trailing backslash leaves the key empty and nothing is copied.
-                Descriptor = Mid(LogValue, 1, I - 1)
+                Section = Mid(LogValue, 1, I - 1)
                 'The key
-                Section = Mid(LogValue, I + 1, Len(LogValue) - I)
-                'If Section = Null then just return log file path, else get the value of the key located in the Section
-                If Section <> Nothing Then
+                Key = Mid(LogValue, I + 1, Len(LogValue) - I)
+                'If Key = Null then just return log file path, else get the value of the key located in the Section
+                If Key <> Nothing Then
                     'Before we read the INI file we need to translate the Pathto the INI file for env vars
                     LogPath = MakeEnvFormat(LogPath)
                     'Reads the Key Value the ini file pointed to by LogPath
-                    KeyVaule = GetINISetting(LogPath, Section, Descriptor)
-                    KeyVaule = KeyVaule & Suffix
+                    KeyValue = GetINISetting(LogPath, Key, Section)
+                    KeyValue = KeyValue & Suffix
                     'Calls copylogfile function to copy the logs to the destination folder
-                    CopyLogFiles(KeyVaule, Destination, MakeFormat(Format))
+                    CopyLogFiles(KeyValue, Destination, MakeFormat(Format))
                 End If
         End Select
     End Sub
