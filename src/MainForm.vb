@@ -93,7 +93,6 @@ Partial Class MainForm
         'The key
         keyValue = Mid(sPath, I + 1, Len(sPath) - I)
         'Converts the short hive name to the .net equivelent then creates the registry key object
-        keyHive = Mid(sPath, 1, 4)
         ' Any hive other than these four leaves RegKey as Nothing, so the check returns False.
         Select Case keyHive
             Case "HKCR" : RegKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(keyPath)
@@ -470,11 +469,10 @@ Err_:
     Public Function GetINISection(ByVal INIFile As String, ByVal Section As String) As String
         'Gets specific information from the INI file
         Dim StrBuf As String
-        Dim NumByte As Long
         StrBuf = Space(1024)
         ' The section comes back as null-separated "key=value" entries in the 1024-character
         ' buffer; Trim strips the padding and the last character dropped is a null.
-        NumByte = GetPrivateProfileSection(Section, StrBuf, 1024, INIFile)
+        GetPrivateProfileSection(Section, StrBuf, 1024, INIFile)
         StrBuf = Trim(StrBuf)
         StrBuf = Mid(StrBuf, 1, Len(StrBuf) - 1)
         GetINISection = StrBuf
